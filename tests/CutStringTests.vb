@@ -1,0 +1,28 @@
+Imports System.Globalization
+Imports System.Threading
+
+' Job 17: cut a string to a display width, under the site's culture zh-CN.
+Public Class CutStringTests
+    Private ReadOnly ops As New OtherOperation
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("zh-CN")
+    End Sub
+
+    <Fact>
+    Public Sub ChineseCharacterCountsTwo()
+        Assert.Equal(4, ops.strlen("ab中"))
+        Assert.Equal(0, ops.strlen("  "))
+    End Sub
+
+    <Fact>
+    Public Sub WiderStringIsCutWithEllipsis()
+        Assert.Equal("二手...", ops.CutString1("二手交易市场", 4))
+        Assert.Equal("二手...", ops.gotTopic("二手交易", "3"))
+    End Sub
+
+    <Fact>
+    Public Sub StringWithinWidthComesBackAsItWas()
+        Assert.Equal("二手ab", ops.CutString1("二手ab", 6))
+    End Sub
+End Class

@@ -1,0 +1,19 @@
+Imports System.Net.Http
+
+' Jobs 8 and 16: the pages made of markup alone open with their heading.
+Public Class MarkupPageTests
+    <Theory>
+    <InlineData("getCode.aspx", "验证码")>
+    <InlineData("infoClassDetail.aspx", "信息分类详情")>
+    <InlineData("tradeGuideDetail.aspx", "交易指南详情")>
+    <InlineData("showLoginInfo.aspx", "登录信息")>
+    <InlineData("WebForm1.aspx", "测试页一")>
+    <InlineData("WebForm2.aspx", "测试页二")>
+    Public Sub PageOpensWithItsHeading(ByVal page As String, ByVal heading As String)
+        Using client As New HttpClient
+            Dim response = client.GetAsync(Site.Url & page).Result
+            Assert.Equal(200, CInt(response.StatusCode))
+            Assert.Contains("<h1>" & heading & "</h1>", response.Content.ReadAsStringAsync().Result)
+        End Using
+    End Sub
+End Class
