@@ -41,6 +41,7 @@ error_log $run/nginx/error.log;
 events {}
 http {
   access_log off;
+  charset utf-8;
   client_body_temp_path $run/nginx; fastcgi_temp_path $run/nginx;
   proxy_temp_path $run/nginx; uwsgi_temp_path $run/nginx; scgi_temp_path $run/nginx;
   client_max_body_size 20m;

@@ -175,7 +175,7 @@ END //
 
 CREATE PROCEDURE SH_selectBuyInfo2(tradeStyle VARCHAR(50))
 BEGIN
-  SELECT p.ProductId, p.productName, p.unitPrice, p.tradeNum, p.oldRank, p.linkMan, p.linkPhone, p.cityName, p.publishDate, p.tradeStyle, p.photo
+  SELECT p.ProductId, p.productName, p.unitPrice, p.tradeNum, p.oldRank, p.linkMan, p.linkPhone, p.cityName, p.publishDate, p.tradeStyle, p.tradeMode, p.photo
   FROM SH_product p WHERE p.tradeStyle = tradeStyle ORDER BY p.ProductId;
 END //
 

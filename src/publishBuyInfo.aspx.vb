@@ -43,6 +43,7 @@ Public Class publishBuyInfo
 
         If Not IsPostBack Then
             GetBigClass()
+            getsmallClass()
         End If
     End Sub
     '获取大类
@@ -136,6 +137,7 @@ Public Class publishBuyInfo
         Dim UpPic_Name As String = String.Concat(arrstr)
         typ = LCase(Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Trim(FileUp.Value), 3))
         If typ = "gif" Or typ = "jpg" Or typ = "bmp" Or typ = "png" Or typ = "tif" Or LCase(Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Trim(FileUp.Value), 4)) = "jpeg" Then '许可分类
+            If LCase(Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Trim(FileUp.Value), 4)) = "jpeg" Then typ = "jpeg"
 
             arrstr(0) = System.DateTime.Now.Year.ToString
             arrstr(1) = System.DateTime.Now.Month.ToString

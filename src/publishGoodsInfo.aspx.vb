@@ -63,6 +63,7 @@ Public Class publishGoodsInfo
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If IsPostBack = False Then
             GetBigClass()
+            getsmallClass()
         End If
     End Sub
     ''' <summary>

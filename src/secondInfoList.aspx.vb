@@ -85,5 +85,6 @@ Public Class secondInfoList
     End Sub
 
     Private Sub pager_PageChanged(ByVal src As System.Object, ByVal e As Wuqi.Webdiyer.PageChangedEventArgs) Handles pager.PageChanged
+        GetSecondInfoData()
     End Sub
 End Class

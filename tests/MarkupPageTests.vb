@@ -9,9 +9,10 @@ Public Class MarkupPageTests
     <InlineData("showLoginInfo.aspx", "登录信息")>
     <InlineData("WebForm1.aspx", "测试页一")>
     <InlineData("WebForm2.aspx", "测试页二")>
+    <InlineData("login.aspx", "会员登录")>
     Public Sub PageOpensWithItsHeading(ByVal page As String, ByVal heading As String)
         Using client As New HttpClient
-            Dim response = client.GetAsync(Site.Url & page).Result
+            Dim response = client.GetAsync(Browser.Url & page).Result
             Assert.Equal(200, CInt(response.StatusCode))
             Assert.Contains("<h1>" & heading & "</h1>", response.Content.ReadAsStringAsync().Result)
         End Using

@@ -1,4 +1,52 @@
-' Where the started site answers (the README's start command).
-Public Module Site
+Imports System.Net
+Imports System.Net.Http
+Imports System.Text.RegularExpressions
+
+' A browser's part for the tests against the started site (the README's start command): it keeps
+' cookies, and posts a page's form back with its hidden fields.
+Public Class Browser
     Public Const Url As String = "http://127.0.0.1:8080/mireRix/"
-End Module
+    Private ReadOnly client As New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer()})
+    Public LastUrl As String
+
+    Public Function Open(ByVal page As String) As String
+        Return Read(client.GetAsync(Url & page).Result)
+    End Function
+
+    ' fields: name, value, name, value, ...
+    Public Function Post(ByVal page As String, ByVal html As String, ByVal ParamArray fields As String()) As String
+        Return Read(client.PostAsync(Url & page, New FormUrlEncodedContent(Values(html, fields))).Result)
+    End Function
+
+    ' Posts as multipart, with a file in the field FileUp.
+    Public Function PostFile(ByVal page As String, ByVal html As String, ByVal fileName As String, ByVal ParamArray fields As String()) As String
+        Dim content As New MultipartFormDataContent()
+        For Each pair In Values(html, fields)
+            content.Add(New StringContent(pair.Value), pair.Key)
+        Next
+        content.Add(New ByteArrayContent(New Byte() {1, 2, 3}), "FileUp", fileName)
+        Return Read(client.PostAsync(Url & page, content).Result)
+    End Function
+
+    Private Shared Function Values(ByVal html As String, ByVal fields As String()) As Dictionary(Of String, String)
+        Dim result As New Dictionary(Of String, String)
+        For Each m As Match In Regex.Matches(html, "<input type=""hidden"" name=""([^""]+)"" id=""[^""]*"" value=""([^""]*)""")
+            result(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
+        Next
+        For i As Integer = 0 To fields.Length - 1 Step 2
+            result(fields(i)) = fields(i + 1)
+        Next
+        Return result
+    End Function
+
+    Private Function Read(ByVal response As HttpResponseMessage) As String
+        LastUrl = response.RequestMessage.RequestUri.ToString()
+        Assert.Equal(200, CInt(response.StatusCode))
+        Return response.Content.ReadAsStringAsync().Result
+    End Function
+
+    ' The value of the option that a select shows as chosen.
+    Public Shared Function Selected(ByVal html As String, ByVal name As String) As String
+        Return Regex.Match(html, "name=""" & Regex.Escape(name) & """[^>]*>\s*<option (?:selected=""selected"" )?value=""([^""]*)""").Groups(1).Value
+    End Function
+End Class
