@@ -179,4 +179,21 @@ BEGIN
   FROM SH_product p WHERE p.tradeStyle = tradeStyle ORDER BY p.ProductId;
 END //
 
+CREATE PROCEDURE SH_AddProductBigClass(bigClassName VARCHAR(50))
+BEGIN
+  INSERT INTO SH_bigClass (bigClassName) VALUES (bigClassName);
+  SELECT LAST_INSERT_ID();
+END //
+
+CREATE PROCEDURE SH_updateFriendLink(friendLinkId INT, friendLinkName VARCHAR(50), friendWebSite VARCHAR(100), webDescription VARCHAR(500))
+BEGIN
+  UPDATE SH_friendLink f SET f.friendLinkName = friendLinkName, f.friendWebSite = friendWebSite, f.webDescription = webDescription
+  WHERE f.friendLinkId = friendLinkId;
+END //
+
+CREATE PROCEDURE SH_deleteProductInfo(ProductId INT)
+BEGIN
+  DELETE FROM SH_product WHERE SH_product.ProductId = ProductId;
+END //
+
 DELIMITER ;

@@ -60,6 +60,11 @@ Public Class ManageBuyInfo
             Response.Redirect("changeBuyInfo.aspx?ProductId=" & ProductIdA.ToString)
 
         End If
+        If e.CommandName = "Delete" Then
+            Dim myDb As New EduRes
+            myDb.Execute(BuyInfoDgrid.DataKeys(e.Item.ItemIndex), "@ProductId", "SH_deleteProductInfo")
+            BindingBuyInfoDgrid()
+        End If
 
     End Sub
 

@@ -132,8 +132,15 @@ Public Class OtherOperation
 
     '添加一个商品大类类型，要求商品大类名称，返回添加的大类编号
     Public Function AddBigClass(ByVal bigClassName As String) As Integer
-
-
+        Dim mycon As New SqlClient.SqlConnection(myDb.getconstr)
+        mycon.Open()
+        Dim comm As New SqlClient.SqlCommand("SH_AddProductBigClass", mycon)
+        comm.CommandType = CommandType.StoredProcedure
+        comm.Parameters.Add("@bigClassName", SqlDbType.VarChar, 50).Value = bigClassName
+        '存储过程返回新大类的编号
+        Dim bigClassId As Integer = CInt(comm.ExecuteScalar)
+        mycon.Close()
+        Return bigClassId
     End Function
     Public Function AddFriendLink(ByVal friendLinkName As String, ByVal friendWebSite As String, ByVal webDescription As String) As Boolean
 

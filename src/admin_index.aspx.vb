@@ -26,7 +26,7 @@ Public Class admin_index
     ''' This method has no Handles clause. It runs only if the button's markup names it as the click
     ''' handler.
     ''' </summary>
-    Private Sub LogoutBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Protected Sub LogoutBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Redirect ends the response, so the session must be cleared before it.
         Session.Clear()
         Response.Redirect("../Second_index.aspx")

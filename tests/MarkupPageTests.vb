@@ -10,6 +10,9 @@ Public Class MarkupPageTests
     <InlineData("WebForm1.aspx", "测试页一")>
     <InlineData("WebForm2.aspx", "测试页二")>
     <InlineData("login.aspx", "会员登录")>
+    <InlineData("Admin/ManageCopyRight.aspx", "版权信息管理")>
+    <InlineData("Admin/ManageUsers.aspx", "会员管理")>
+    <InlineData("Admin/ManageGongGao.aspx", "公告管理")>
     Public Sub PageOpensWithItsHeading(ByVal page As String, ByVal heading As String)
         Using client As New HttpClient
             Dim response = client.GetAsync(Browser.Url & page).Result

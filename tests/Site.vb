@@ -45,6 +45,15 @@ Public Class Browser
         Return response.Content.ReadAsStringAsync().Result
     End Function
 
+    ' What pattern's first group finds in the grid row that shows text, in a cell or in a text box.
+    Public Shared Function Row(ByVal html As String, ByVal text As String, ByVal pattern As String) As List(Of String)
+        Dim tr As String = html.Split({"<tr"}, StringSplitOptions.None).First(Function(r) r.Contains("<td") AndAlso (r.Contains("<td>" & text & "</td>") OrElse r.Contains("value=""" & text & """")))
+        Return Regex.Matches(tr, pattern).Cast(Of Match)().Select(Function(m) m.Groups(1).Value).ToList()
+    End Function
+
+    Public Const PostBacks As String = "__doPostBack\(&#39;([^&]+)&#39;"
+    Public Const TextBoxes As String = "<input type=""text"" value=""[^""]*"" name=""([^""]+)"""
+
     ' The value of the option that a select shows as chosen.
     Public Shared Function Selected(ByVal html As String, ByVal name As String) As String
         Return Regex.Match(html, "name=""" & Regex.Escape(name) & """[^>]*>\s*<option (?:selected=""selected"" )?value=""([^""]*)""").Groups(1).Value
