@@ -163,13 +163,12 @@ BEGIN
     provinceName, cityName, linkPhone, qicQ, thisCity, userId, withinDate, tradeMode);
 END //
 
+-- A sale offer is stored as a buy request is; tradeStyle tells them apart.
 CREATE PROCEDURE SH_AddGoodsInfo(productName VARCHAR(100), photo VARCHAR(100), bigClassId INT, smallClassId INT, tradeStyle VARCHAR(50),
   unitPrice DOUBLE, tradeNum INT, oldRank VARCHAR(50), linkAdress VARCHAR(100), remark VARCHAR(500), linkMan VARCHAR(50), email VARCHAR(100),
   provinceName VARCHAR(50), cityName VARCHAR(50), linkPhone VARCHAR(100), qicQ VARCHAR(100), thisCity VARCHAR(10), userId INT, withinDate INT, tradeMode VARCHAR(50))
 BEGIN
-  INSERT INTO SH_product (productName, photo, bigClassId, smallClassId, tradeStyle, unitPrice, tradeNum, oldRank, linkAdress, remark, linkMan, email,
-    provinceName, cityName, linkPhone, qicQ, thisCity, userId, withinDate, tradeMode)
-  VALUES (productName, photo, bigClassId, smallClassId, tradeStyle, unitPrice, tradeNum, oldRank, linkAdress, remark, linkMan, email,
+  CALL SH_AddBuyInfo(productName, photo, bigClassId, smallClassId, tradeStyle, unitPrice, tradeNum, oldRank, linkAdress, remark, linkMan, email,
     provinceName, cityName, linkPhone, qicQ, thisCity, userId, withinDate, tradeMode);
 END //
 
