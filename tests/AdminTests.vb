@@ -4,11 +4,8 @@ Public Class AdminTests
     Private ReadOnly db As New EduRes
 
     Private Function Publish(ByVal tradeStyle As String, ByVal name As String) As Integer
-        Dim page As String = If(tradeStyle = "求购", "publishBuyInfo.aspx", "publishGoodsInfo.aspx")
-        Dim form As String = web.Open(page)
-        web.Post(page, form, "productNameTxtBox", name, "productBigClassList", "1", "productSmallClassList", Browser.Selected(form, "productSmallClassList"),
-            "productRankList", "全新", "TradeModeList", "任意", "theSameCityRlist", "是", "priceTxtBox", "1", "NumTxtBox", "1", "EffectDayTxtBox", "7", "submitBtn", "发布")
-        Return CInt(db.DS(tradeStyle, "@tradeStyle", "SH_selectBuyInfo2").Tables(0).Select("productName = '" & name & "'").Single()("ProductId"))
+        web.Publish(If(tradeStyle = "求购", "publishBuyInfo.aspx", "publishGoodsInfo.aspx"), name)
+        Return CInt(Browser.Product(tradeStyle, name)("ProductId"))
     End Function
 
     <Fact>

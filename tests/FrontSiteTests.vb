@@ -3,24 +3,8 @@ Public Class FrontSiteTests
     Private ReadOnly web As New Browser
     Private ReadOnly db As New EduRes
 
-    ' Publishes one product through the page (publishBuyInfo or publishGoodsInfo) in the big class shown first.
-    Private Function Publish(ByVal page As String, ByVal name As String, Optional ByVal fileName As String = "photo.txt") As String
-        Dim form As String = web.Open(page)
-        Return web.PostFile(page, form, fileName, "productNameTxtBox", name,
-            "productBigClassList", Browser.Selected(form, "productBigClassList"),
-            "productSmallClassList", Browser.Selected(form, "productSmallClassList"),
-            "productRankList", "全新", "TradeModeList", "邮寄", "theSameCityRlist", "是",
-            "priceTxtBox", "12.5", "NumTxtBox", "1", "EffectDayTxtBox", "30", "shen", "广东", "city", "广州",
-            "linkManTxtBox", "张三", "linkPhoneTxtBox", "123", "linkAdressTxtBox", "中山路", "EmailTxtBox", "a@b.c",
-            "linkQQTxtBox", "1", "productDetailTxtBox", "九成新", "submitBtn", "发布")
-    End Function
-
     Private Function Search(ByVal name As String, ByVal bigClassId As String) As String
         Return web.Post("Second_index.aspx", web.Open("Second_index.aspx"), "productNametxtBox", name, "bigClassList", bigClassId, "InfoSearchBtn", "搜索")
-    End Function
-
-    Private Function Product(ByVal tradeStyle As String, ByVal name As String) As DataRow
-        Return db.DS(tradeStyle, "@tradeStyle", "SH_selectBuyInfo2").Tables(0).Select("productName = '" & name & "'").Single()
     End Function
 
     <Fact>
@@ -33,7 +17,7 @@ Public Class FrontSiteTests
     <Fact>
     Public Sub SearchFindsProductOfChosenBigClassOnly()
         Dim name As String = DatabaseTests.Unique("search")
-        Publish("publishGoodsInfo.aspx", name)
+        web.Publish("publishGoodsInfo.aspx", name)
         Dim found As String = Search(name, "1")
         Assert.Contains("secondInfoList.aspx", web.LastUrl)
         Assert.Contains("<b>" & name & "</b>", found)
@@ -44,7 +28,7 @@ Public Class FrontSiteTests
     Public Sub PageLinkShowsTheRest()
         Dim name As String = DatabaseTests.Unique("page")
         For i As Integer = 1 To 11
-            Publish("publishGoodsInfo.aspx", name)
+            web.Publish("publishGoodsInfo.aspx", name)
         Next
         Dim first As String = Search(name, "1")
         Assert.Contains("记录总数：<font color =blue><b>11</b>", first)
@@ -98,20 +82,20 @@ Public Class FrontSiteTests
     <Fact>
     Public Sub PublishBuyInfoStoresRowWithAndWithoutPicture()
         Dim name As String = DatabaseTests.Unique("求购")
-        Assert.Contains("上传成功", Publish("publishBuyInfo.aspx", name, "photo.jpeg"))
-        Dim photo As String = Product("求购", name)("photo").ToString()
+        Assert.Contains("上传成功", web.Publish("publishBuyInfo.aspx", name, "photo.jpeg"))
+        Dim photo As String = Browser.Product("求购", name)("photo").ToString()
         Assert.EndsWith(".jpeg", photo)
         Assert.Equal(3, web.Open("Photos/" & photo).Length)
         Dim other As String = name & "b"
-        Assert.Contains("只能上传扩展名为", Publish("publishBuyInfo.aspx", other))
-        Assert.True(IsDBNull(Product("求购", other)("photo")))
+        Assert.Contains("只能上传扩展名为", web.Publish("publishBuyInfo.aspx", other))
+        Assert.True(IsDBNull(Browser.Product("求购", other)("photo")))
     End Sub
 
     <Fact>
     Public Sub PublishGoodsInfoStoresRowWithTradeMode()
         Dim name As String = DatabaseTests.Unique("出售")
-        Assert.Contains("confirm('添加成功", Publish("publishGoodsInfo.aspx", name, "photo.gif"))
-        Dim row As DataRow = Product("出售", name)
+        Assert.Contains("confirm('添加成功", web.Publish("publishGoodsInfo.aspx", name, "photo.gif"))
+        Dim row As DataRow = Browser.Product("出售", name)
         Assert.Equal("邮寄", row("tradeMode"))
         Assert.EndsWith(".gif", row("photo").ToString())
     End Sub

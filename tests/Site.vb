@@ -45,6 +45,23 @@ Public Class Browser
         Return response.Content.ReadAsStringAsync().Result
     End Function
 
+    ' Publishes one product through the page (publishBuyInfo or publishGoodsInfo) in the big class shown first.
+    Public Function Publish(ByVal page As String, ByVal name As String, Optional ByVal fileName As String = "photo.txt") As String
+        Dim form As String = Open(page)
+        Return PostFile(page, form, fileName, "productNameTxtBox", name,
+            "productBigClassList", Browser.Selected(form, "productBigClassList"),
+            "productSmallClassList", Browser.Selected(form, "productSmallClassList"),
+            "productRankList", "全新", "TradeModeList", "邮寄", "theSameCityRlist", "是",
+            "priceTxtBox", "12.5", "NumTxtBox", "1", "EffectDayTxtBox", "30", "shen", "广东", "city", "广州",
+            "linkManTxtBox", "张三", "linkPhoneTxtBox", "123", "linkAdressTxtBox", "中山路", "EmailTxtBox", "a@b.c",
+            "linkQQTxtBox", "1", "productDetailTxtBox", "九成新", "submitBtn", "发布")
+    End Function
+
+    ' The row that SH_selectBuyInfo2 gives for the product of that trade style and name.
+    Public Shared Function Product(ByVal tradeStyle As String, ByVal name As String) As DataRow
+        Return New EduRes().DS(tradeStyle, "@tradeStyle", "SH_selectBuyInfo2").Tables(0).Select("productName = '" & name & "'").Single()
+    End Function
+
     ' What pattern's first group finds in the grid row that shows text, in a cell or in a text box.
     Public Shared Function Row(ByVal html As String, ByVal text As String, ByVal pattern As String) As List(Of String)
         Dim tr As String = html.Split({"<tr"}, StringSplitOptions.None).First(Function(r) r.Contains("<td") AndAlso (r.Contains("<td>" & text & "</td>") OrElse r.Contains("value=""" & text & """")))
