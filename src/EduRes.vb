@@ -6,14 +6,15 @@ Public Class EduRes
 	'电教资源数据访问层
 #Region "dropDown  数据集"
 	Public Overloads Function DatasetdropDown(ByVal sqlstr As String) As DataSet
-		Dim sqlconnection As New SqlConnection(getconstr)
-		sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
-		Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
-		Dim returnDS As New DataSet
-		sqldataadapter.Fill(returnDS)
-		sqlconnection.Close()
-		Return returnDS
+		Using sqlconnection As New SqlConnection(getconstr)
+			sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
+			Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
+			Dim returnDS As New DataSet
+			sqldataadapter.Fill(returnDS)
+			sqlconnection.Close()
+			Return returnDS
+		End Using
 	End Function
 
 #End Region
@@ -21,16 +22,17 @@ Public Class EduRes
 #Region "DS"
 
 	Public Overloads Function DS(ByVal sqlstr As String) As DataSet
-		Dim sqlconnection As New SqlConnection(getconstr)
-		sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
+		Using sqlconnection As New SqlConnection(getconstr)
+			sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
 
-		Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
-		Dim returnDS As New DataSet
-		sqldataadapter.Fill(returnDS)
-		sqlconnection.Close()
-		Return returnDS
+			Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
+			Dim returnDS As New DataSet
+			sqldataadapter.Fill(returnDS)
+			sqlconnection.Close()
+			Return returnDS
+		End Using
 	End Function
 	Public Overloads Function DS(ByVal sqlcom As SqlClient.SqlCommand, ByVal tableName As String) As DataSet
 		Try
@@ -42,117 +44,121 @@ Public Class EduRes
 
 		Catch e As Exception
 			Console.WriteLine("Exception in Main:" & e.Message)
-			Exit Function
+			Throw
 
 		End Try
 	End Function
 
 	'DS 存储过程 1个参数
 	Public Overloads Function DS(ByVal parameterValue1 As Integer, ByVal parameterName1 As String, ByVal sqlstr As String) As DataSet
-		Dim sqlconnection As New SqlConnection(getconstr)
-		sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int).Value = parameterValue1
+		Using sqlconnection As New SqlConnection(getconstr)
+			sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int).Value = parameterValue1
 
-		sqlcommand.ExecuteNonQuery()
-		Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
-		Dim returnDS As New DataSet
-		sqldataadapter.Fill(returnDS)
-		sqlconnection.Close()
-		Return returnDS
+			Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
+			Dim returnDS As New DataSet
+			sqldataadapter.Fill(returnDS)
+			sqlconnection.Close()
+			Return returnDS
+		End Using
 	End Function
 	'2个int参数
 	Public Overloads Function DS(ByVal parameterValue1 As Integer, ByVal parameterValue2 As Integer, ByVal parameterName1 As String, ByVal parameterName2 As String, ByVal sqlstr As String) As DataSet
-		Dim sqlconnection As New SqlConnection(getconstr)
-		sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int).Value = parameterValue1
-		sqlcommand.Parameters.Add(parameterName2, SqlDbType.Int).Value = parameterValue2
+		Using sqlconnection As New SqlConnection(getconstr)
+			sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int).Value = parameterValue1
+			sqlcommand.Parameters.Add(parameterName2, SqlDbType.Int).Value = parameterValue2
 
-		sqlcommand.ExecuteNonQuery()
-		Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
-		Dim returnDS As New DataSet
-		sqldataadapter.Fill(returnDS)
-		sqlconnection.Close()
-		Return returnDS
+			Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
+			Dim returnDS As New DataSet
+			sqldataadapter.Fill(returnDS)
+			sqlconnection.Close()
+			Return returnDS
+		End Using
 	End Function
 	'3个int
 	Public Overloads Function DS(ByVal parameterValue1 As Integer, ByVal parameterValue2 As Integer, ByVal parameterValue3 As Integer, ByVal parameterName1 As String, ByVal parameterName2 As String, ByVal parameterName3 As String, ByVal sqlstr As String) As DataSet
-		Dim sqlconnection As New SqlConnection(getconstr)
-		sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int).Value = parameterValue1
-		sqlcommand.Parameters.Add(parameterName2, SqlDbType.Int).Value = parameterValue2
-		sqlcommand.Parameters.Add(parameterName3, SqlDbType.Int).Value = parameterValue3
+		Using sqlconnection As New SqlConnection(getconstr)
+			sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int).Value = parameterValue1
+			sqlcommand.Parameters.Add(parameterName2, SqlDbType.Int).Value = parameterValue2
+			sqlcommand.Parameters.Add(parameterName3, SqlDbType.Int).Value = parameterValue3
 
-		sqlcommand.ExecuteNonQuery()
-		Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
-		Dim returnDS As New DataSet
-		sqldataadapter.Fill(returnDS)
-		sqlconnection.Close()
-		Return returnDS
+			Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
+			Dim returnDS As New DataSet
+			sqldataadapter.Fill(returnDS)
+			sqlconnection.Close()
+			Return returnDS
+		End Using
 	End Function
 	Public Overloads Function DS(ByVal parameterValue1 As Integer, ByVal parameterValue2 As String, ByVal parameterName1 As String, ByVal parameterName2 As String, ByVal sqlstr As String) As DataSet
-		Dim sqlconnection As New SqlConnection(getconstr)
-		sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int).Value = parameterValue1
-		sqlcommand.Parameters.Add(parameterName2, SqlDbType.Char, 100).Value = parameterValue2
-		Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
-		Dim returnDS As New DataSet
-		sqldataadapter.Fill(returnDS)
-		sqlconnection.Close()
-		Return returnDS
+		Using sqlconnection As New SqlConnection(getconstr)
+			sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int).Value = parameterValue1
+			sqlcommand.Parameters.Add(parameterName2, SqlDbType.Char, 100).Value = parameterValue2
+			Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
+			Dim returnDS As New DataSet
+			sqldataadapter.Fill(returnDS)
+			sqlconnection.Close()
+			Return returnDS
+		End Using
 	End Function
 
 	Public Overloads Function DS(ByVal parameterValue1 As String, ByVal parameterName1 As String, ByVal sqlstr As String) As DataSet
-		Dim sqlconnection As New SqlConnection(getconstr)
-		sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.Parameters.Add(parameterName1, SqlDbType.VarChar, 100).Value = parameterValue1
+		Using sqlconnection As New SqlConnection(getconstr)
+			sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.Parameters.Add(parameterName1, SqlDbType.VarChar, 100).Value = parameterValue1
 
-		Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
-		Dim returnDS As New DataSet
-		sqldataadapter.Fill(returnDS)
-		sqlconnection.Close()
-		Return returnDS
+			Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
+			Dim returnDS As New DataSet
+			sqldataadapter.Fill(returnDS)
+			sqlconnection.Close()
+			Return returnDS
+		End Using
 	End Function
 
 	'DS 存储过程 2个char参数
 	Public Overloads Function DS(ByVal parameterValue1 As String, ByVal parameterValue2 As String, ByVal parameterName1 As String, ByVal parameterName2 As String, ByVal sqlstr As String) As DataSet
-		Dim sqlconnection As New SqlConnection(getconstr)
-		sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.Parameters.Add(parameterName1, SqlDbType.NChar, 400).Value = parameterValue1
-		sqlcommand.Parameters.Add(parameterName2, SqlDbType.NChar, 400).Value = parameterValue2
+		Using sqlconnection As New SqlConnection(getconstr)
+			sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.Parameters.Add(parameterName1, SqlDbType.NChar, 400).Value = parameterValue1
+			sqlcommand.Parameters.Add(parameterName2, SqlDbType.NChar, 400).Value = parameterValue2
 
-		Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
-		Dim returnDS As New DataSet
-		sqldataadapter.Fill(returnDS)
-		sqlconnection.Close()
-		Return returnDS
+			Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
+			Dim returnDS As New DataSet
+			sqldataadapter.Fill(returnDS)
+			sqlconnection.Close()
+			Return returnDS
+		End Using
 	End Function
 
 	'DS 存储过程 3个char参数
 	Public Overloads Function DS(ByVal parameterValue1 As String, ByVal parameterValue2 As String, ByVal parameterValue3 As String, ByVal parameterName1 As String, ByVal parameterName2 As String, ByVal parameterName3 As String, ByVal sqlstr As String) As DataSet
-		Dim sqlconnection As New SqlConnection(getconstr)
-		sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.Parameters.Add(parameterName1, SqlDbType.NChar, 400).Value = parameterValue1
-		sqlcommand.Parameters.Add(parameterName2, SqlDbType.NChar, 400).Value = parameterValue2
-		sqlcommand.Parameters.Add(parameterName3, SqlDbType.NChar, 400).Value = parameterValue3
-		Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
-		Dim returnDS As New DataSet
-		sqldataadapter.Fill(returnDS)
-		sqlconnection.Close()
-		Return returnDS
+		Using sqlconnection As New SqlConnection(getconstr)
+			sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.Parameters.Add(parameterName1, SqlDbType.NChar, 400).Value = parameterValue1
+			sqlcommand.Parameters.Add(parameterName2, SqlDbType.NChar, 400).Value = parameterValue2
+			sqlcommand.Parameters.Add(parameterName3, SqlDbType.NChar, 400).Value = parameterValue3
+			Dim sqldataadapter As New SqlDataAdapter(sqlcommand)
+			Dim returnDS As New DataSet
+			sqldataadapter.Fill(returnDS)
+			sqlconnection.Close()
+			Return returnDS
+		End Using
 	End Function
 #End Region
 #Region "SqlDR"
@@ -214,74 +220,79 @@ Public Class EduRes
 #Region "Execute"
 	'Execute 存储过程
 	Public Overloads Function Execute(ByVal sqlstr As String) As Object
-		Dim sqlconnection As New SqlConnection(getconstr)
-		sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.ExecuteNonQuery()
-		sqlconnection.Close()
+		Using sqlconnection As New SqlConnection(getconstr)
+			sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.ExecuteNonQuery()
+			sqlconnection.Close()
 
+		End Using
 	End Function
 
 	Public Overloads Function Execute(ByVal parametervalue As Integer, ByVal parameterName As String, ByVal sqlstr As String) As Boolean
-		Dim Sqlconnection As New SqlConnection(getconstr)
-		Sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, Sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.Parameters.Add(parameterName, SqlDbType.Int).Value = parametervalue
-		Dim test As Integer = sqlcommand.ExecuteNonQuery()
-		Sqlconnection.Close()
-		If test <> Nothing Then
-			Return True
-		Else
-			Return False
-		End If
+		Using Sqlconnection As New SqlConnection(getconstr)
+			Sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, Sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.Parameters.Add(parameterName, SqlDbType.Int).Value = parametervalue
+			Dim test As Integer = sqlcommand.ExecuteNonQuery()
+			Sqlconnection.Close()
+			If test <> Nothing Then
+				Return True
+			Else
+				Return False
+			End If
 
+		End Using
 	End Function
 	Public Overloads Function Execute(ByVal parametervalue As String, ByVal parameterName As String, ByVal sqlstr As String) As Boolean
-		Dim Sqlconnection As New SqlConnection(getconstr)
-		Sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, Sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.Parameters.Add(parameterName, SqlDbType.VarChar, 400).Value = parametervalue
-		Dim test As Integer = sqlcommand.ExecuteNonQuery()
-		Sqlconnection.Close()
-		If test <> Nothing Then
-			Return True
-		Else
-			Return False
-		End If
+		Using Sqlconnection As New SqlConnection(getconstr)
+			Sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, Sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.Parameters.Add(parameterName, SqlDbType.VarChar, 400).Value = parametervalue
+			Dim test As Integer = sqlcommand.ExecuteNonQuery()
+			Sqlconnection.Close()
+			If test <> Nothing Then
+				Return True
+			Else
+				Return False
+			End If
 
+		End Using
 	End Function
 
 	'2个参数
 	Public Overloads Function Execute(ByVal parametervalue1 As String, ByVal parametervalue2 As String, ByVal parameterName1 As String, ByVal parameterName2 As String, ByVal sqlstr As String) As Object
-		Dim Sqlconnection As New SqlConnection(getconstr)
-		Sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, Sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		sqlcommand.Parameters.Add(parameterName1, SqlDbType.VarChar, 400).Value = parametervalue1
-		sqlcommand.Parameters.Add(parameterName2, SqlDbType.VarChar, 400).Value = parametervalue2
-		sqlcommand.ExecuteNonQuery()
+		Using Sqlconnection As New SqlConnection(getconstr)
+			Sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, Sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			sqlcommand.Parameters.Add(parameterName1, SqlDbType.VarChar, 400).Value = parametervalue1
+			sqlcommand.Parameters.Add(parameterName2, SqlDbType.VarChar, 400).Value = parametervalue2
+			sqlcommand.ExecuteNonQuery()
 
+		End Using
 	End Function
 	Public Overloads Function Execute(ByVal parametervalue1 As Integer, ByVal parametervalue2 As String, ByVal parameterName1 As String, ByVal parameterName2 As String, ByVal sqlstr As String) As Boolean
-		Dim Sqlconnection As New SqlConnection(getconstr)
-		Sqlconnection.Open()
-		Dim sqlcommand As New SqlCommand(sqlstr, Sqlconnection)
-		sqlcommand.CommandType = CommandType.StoredProcedure
-		'因为ID是int型的
-		sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int, 4).Value = parametervalue1
-		sqlcommand.Parameters.Add(parameterName2, SqlDbType.VarChar, 400).Value = parametervalue2
-		Dim test As Integer = sqlcommand.ExecuteNonQuery()
-		Sqlconnection.Close()
-		If test <> Nothing Then
+		Using Sqlconnection As New SqlConnection(getconstr)
+			Sqlconnection.Open()
+			Dim sqlcommand As New SqlCommand(sqlstr, Sqlconnection)
+			sqlcommand.CommandType = CommandType.StoredProcedure
+			'因为ID是int型的
+			sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int, 4).Value = parametervalue1
+			sqlcommand.Parameters.Add(parameterName2, SqlDbType.VarChar, 400).Value = parametervalue2
+			Dim test As Integer = sqlcommand.ExecuteNonQuery()
+			Sqlconnection.Close()
+			If test <> Nothing Then
 
-			Return True
-		Else
-			Return False
-		End If
+				Return True
+			Else
+				Return False
+			End If
 
+		End Using
 	End Function
 
 #End Region
@@ -314,38 +325,40 @@ Public Class EduRes
 	End Function
 	'修改用户信息
 	Public Function UpDateUserInfo(ByVal UserName As String, ByVal OldPassWord As String, ByVal NewPassWord As String) As Boolean
-		Dim Sqlconnection As New SqlConnection(getconstr)
-		Dim Sqlcommand As New SqlCommand("Sp_ChangeUserAccount ", Sqlconnection)
-		Sqlcommand.CommandType = CommandType.StoredProcedure
-		Dim pra As SqlParameter = Sqlcommand.Parameters.Add("ReturnValue", SqlDbType.Int)
-		pra.Direction = ParameterDirection.ReturnValue
-		With Sqlcommand.Parameters
-			.Add("@UserName", SqlDbType.VarChar, 50).Value = UserName
-			.Add("@OldPassWord", SqlDbType.VarChar, 50).Value = OldPassWord
-			.Add("@NewPassWord", SqlDbType.VarChar, 50).Value = NewPassWord
-		End With
-		Sqlconnection.Open()
-		Sqlcommand.ExecuteNonQuery()
-		If (Sqlcommand.Parameters("ReturnValue").Value = 0) Then
-			Return True
-		Else
-			Return False
-		End If
+		Using Sqlconnection As New SqlConnection(getconstr)
+			Dim Sqlcommand As New SqlCommand("Sp_ChangeUserAccount ", Sqlconnection)
+			Sqlcommand.CommandType = CommandType.StoredProcedure
+			Dim pra As SqlParameter = Sqlcommand.Parameters.Add("ReturnValue", SqlDbType.Int)
+			pra.Direction = ParameterDirection.ReturnValue
+			With Sqlcommand.Parameters
+				.Add("@UserName", SqlDbType.VarChar, 50).Value = UserName
+				.Add("@OldPassWord", SqlDbType.VarChar, 50).Value = OldPassWord
+				.Add("@NewPassWord", SqlDbType.VarChar, 50).Value = NewPassWord
+			End With
+			Sqlconnection.Open()
+			Sqlcommand.ExecuteNonQuery()
+			If (Sqlcommand.Parameters("ReturnValue").Value = 0) Then
+				Return True
+			Else
+				Return False
+			End If
+		End Using
 	End Function
 	'注册用户执行查询操作
 	Public Function Login(ByVal Str As String, ByVal Str1 As String, ByVal Str2 As String) As Integer
-		Dim Sqlconnection As New SqlConnection(getconstr)
-		Sqlconnection.Open()
-		Dim SqlCommand1 As New SqlCommand(Str, Sqlconnection)
-		SqlCommand1.CommandType = CommandType.StoredProcedure
-		SqlCommand1.Parameters.Add("@userName", Str1)
-		SqlCommand1.Parameters.Add("@userPsw", Str2)
-		Dim obj As Integer = Convert.ToInt32(SqlCommand1.ExecuteScalar())
-		If SqlCommand1.ExecuteScalar() <> Nothing Then
-			Return obj
-		Else
-			Return 0
-		End If
+		Using Sqlconnection As New SqlConnection(getconstr)
+			Sqlconnection.Open()
+			Dim SqlCommand1 As New SqlCommand(Str, Sqlconnection)
+			SqlCommand1.CommandType = CommandType.StoredProcedure
+			SqlCommand1.Parameters.Add("@userName", Str1)
+			SqlCommand1.Parameters.Add("@userPsw", Str2)
+			Dim obj As Integer = Convert.ToInt32(SqlCommand1.ExecuteScalar())
+			If SqlCommand1.ExecuteScalar() <> Nothing Then
+				Return obj
+			Else
+				Return 0
+			End If
+		End Using
 	End Function
 
 End Class

@@ -78,49 +78,50 @@ Public Class publishBuyInfo
 
 
         '添加对象到数据库中。 
-        Dim myConnection As New SqlConnection(connStr)
-        myConnection.Open()
+        Using myConnection As New SqlConnection(connStr)
+            myConnection.Open()
 
 
-        Dim myCommand As New SqlCommand("SH_AddBuyInfo", myConnection)
-        myCommand.CommandType = CommandType.StoredProcedure
-        With myCommand.Parameters
-            .Add("@productName", SqlDbType.NChar, 100).Value = productNameTxtBox.Text.Trim
-            .Add("@photo", SqlDbType.NChar, 100).Value = Me.GetProductPhoto()
-            .Add("@bigClassId", SqlDbType.Int, 4).Value = productBigClassList.SelectedValue
-            .Add("@smallClassId", SqlDbType.Int, 4).Value = productSmallClassList.SelectedValue
-            .Add("@tradeStyle", SqlDbType.NVarChar, 50).Value = "求购"
-            .Add("@unitPrice", SqlDbType.Float).Value = CDbl(priceTxtBox.Text)
-            .Add("@tradeNum", SqlDbType.Int, 4).Value = CInt(NumTxtBox.Text)
-            .Add("@oldRank ", SqlDbType.NVarChar, 50).Value = productRankList.SelectedItem.Text
-            .Add("@linkAdress", SqlDbType.VarChar, 100).Value = linkAdressTxtBox.Text.Trim
-            .Add("@remark", SqlDbType.NVarChar, 500).Value = productDetailTxtBox.Text.Trim
-            .Add("@linkMan", SqlDbType.NVarChar, 50).Value = linkManTxtBox.Text.Trim
-            .Add("@email ", SqlDbType.NVarChar, 100).Value = EmailTxtBox.Text.Trim
-            .Add("@provinceName ", SqlDbType.VarChar, 50).Value = proVince
-            .Add("@cityName", SqlDbType.VarChar, 50).Value = city
-            .Add("@linkPhone", SqlDbType.NVarChar, 100).Value = linkPhoneTxtBox.Text.Trim
-            .Add("@qicQ", SqlDbType.NVarChar, 100).Value = linkQQTxtBox.Text.Trim
-            .Add("@thisCity", SqlDbType.VarChar, 10).Value = theSameCityRlist.SelectedItem.Text.Trim
+            Dim myCommand As New SqlCommand("SH_AddBuyInfo", myConnection)
+            myCommand.CommandType = CommandType.StoredProcedure
+            With myCommand.Parameters
+                .Add("@productName", SqlDbType.NChar, 100).Value = productNameTxtBox.Text.Trim
+                .Add("@photo", SqlDbType.NChar, 100).Value = Me.GetProductPhoto()
+                .Add("@bigClassId", SqlDbType.Int, 4).Value = productBigClassList.SelectedValue
+                .Add("@smallClassId", SqlDbType.Int, 4).Value = productSmallClassList.SelectedValue
+                .Add("@tradeStyle", SqlDbType.NVarChar, 50).Value = "求购"
+                .Add("@unitPrice", SqlDbType.Float).Value = CDbl(priceTxtBox.Text)
+                .Add("@tradeNum", SqlDbType.Int, 4).Value = CInt(NumTxtBox.Text)
+                .Add("@oldRank ", SqlDbType.NVarChar, 50).Value = productRankList.SelectedItem.Text
+                .Add("@linkAdress", SqlDbType.VarChar, 100).Value = linkAdressTxtBox.Text.Trim
+                .Add("@remark", SqlDbType.NVarChar, 500).Value = productDetailTxtBox.Text.Trim
+                .Add("@linkMan", SqlDbType.NVarChar, 50).Value = linkManTxtBox.Text.Trim
+                .Add("@email ", SqlDbType.NVarChar, 100).Value = EmailTxtBox.Text.Trim
+                .Add("@provinceName ", SqlDbType.VarChar, 50).Value = proVince
+                .Add("@cityName", SqlDbType.VarChar, 50).Value = city
+                .Add("@linkPhone", SqlDbType.NVarChar, 100).Value = linkPhoneTxtBox.Text.Trim
+                .Add("@qicQ", SqlDbType.NVarChar, 100).Value = linkQQTxtBox.Text.Trim
+                .Add("@thisCity", SqlDbType.VarChar, 10).Value = theSameCityRlist.SelectedItem.Text.Trim
 
-            .Add("@userId", SqlDbType.Int, 4).Value = 1  '用户ID
-            .Add("@withinDate", SqlDbType.Int, 4).Value = CInt(EffectDayTxtBox.Text.Trim)
-            .Add("@tradeMode", SqlDbType.VarChar, 50).Value = "任意"
-        End With
-
-
-        Dim R As Integer = myCommand.ExecuteNonQuery()
-        myConnection.Close()
+                .Add("@userId", SqlDbType.Int, 4).Value = 1  '用户ID
+                .Add("@withinDate", SqlDbType.Int, 4).Value = CInt(EffectDayTxtBox.Text.Trim)
+                .Add("@tradeMode", SqlDbType.VarChar, 50).Value = "任意"
+            End With
 
 
-        If R <> 0 Then
-            Response.Write("<script language = 'javascript'>confirm('添加成功 ');</script>")
+            Dim R As Integer = myCommand.ExecuteNonQuery()
+            myConnection.Close()
 
-        Else
-            Response.Write("<script language = 'javascript'>alert('没有添加成功 ');</script>")
 
-        End If
+            If R <> 0 Then
+                Response.Write("<script language = 'javascript'>confirm('添加成功 ');</script>")
 
+            Else
+                Response.Write("<script language = 'javascript'>alert('没有添加成功 ');</script>")
+
+            End If
+
+        End Using
     End Sub
 
     '产品图片上传放置在服务器的目录

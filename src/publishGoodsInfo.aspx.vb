@@ -105,52 +105,53 @@ Public Class publishGoodsInfo
         Dim provinceName As String = Request.Form.Get("shen")
 
         Dim othertools As New OtherOperation
-        Dim myconn As New SqlConnection(myConstr)
-        myconn.Open()
-        Dim cmd As New SqlCommand("SH_AddGoodsInfo", myconn)
+        Using myconn As New SqlConnection(myConstr)
+            myconn.Open()
+            Dim cmd As New SqlCommand("SH_AddGoodsInfo", myconn)
 
-        cmd.CommandType = CommandType.StoredProcedure
-        With cmd.Parameters
+            cmd.CommandType = CommandType.StoredProcedure
+            With cmd.Parameters
 
-            .Add("@productName", SqlDbType.NChar, 100).Value = productNameTxtBox.Text.Trim()
-            .Add("@photo", SqlDbType.NChar, 100).Value = GetProductPhoto()
-            .Add("@bigClassId", SqlDbType.Int, 4).Value = Me.productBigClassList.SelectedValue
+                .Add("@productName", SqlDbType.NChar, 100).Value = productNameTxtBox.Text.Trim()
+                .Add("@photo", SqlDbType.NChar, 100).Value = GetProductPhoto()
+                .Add("@bigClassId", SqlDbType.Int, 4).Value = Me.productBigClassList.SelectedValue
 
-            .Add("@smallClassId", SqlDbType.Int, 4).Value = Me.productSmallClassList.SelectedValue
+                .Add("@smallClassId", SqlDbType.Int, 4).Value = Me.productSmallClassList.SelectedValue
 
-            .Add("@tradeStyle", SqlDbType.NVarChar, 50).Value = "出售"
+                .Add("@tradeStyle", SqlDbType.NVarChar, 50).Value = "出售"
 
-            .Add("@unitPrice", SqlDbType.Float).Value = CDbl(priceTxtBox.Text)
-            .Add("@tradeNum", SqlDbType.Int, 4).Value = CInt(NumTxtBox.Text)
+                .Add("@unitPrice", SqlDbType.Float).Value = CDbl(priceTxtBox.Text)
+                .Add("@tradeNum", SqlDbType.Int, 4).Value = CInt(NumTxtBox.Text)
 
-            .Add("@oldRank ", SqlDbType.NVarChar, 50).Value = Me.productRankList.SelectedItem.Text
+                .Add("@oldRank ", SqlDbType.NVarChar, 50).Value = Me.productRankList.SelectedItem.Text
 
-            .Add("@linkAdress", SqlDbType.VarChar, 100).Value = Me.linkAdressTxtBox.Text.Trim()
+                .Add("@linkAdress", SqlDbType.VarChar, 100).Value = Me.linkAdressTxtBox.Text.Trim()
 
-            .Add("@remark", SqlDbType.NVarChar, 500).Value = Me.productDetailTxtBox.Text.Trim()
+                .Add("@remark", SqlDbType.NVarChar, 500).Value = Me.productDetailTxtBox.Text.Trim()
 
-            .Add("@linkMan", SqlDbType.NVarChar, 50).Value = linkManTxtBox.Text.Trim()
-            .Add("@email ", SqlDbType.NVarChar, 100).Value = EmailTxtBox.Text.Trim()
+                .Add("@linkMan", SqlDbType.NVarChar, 50).Value = linkManTxtBox.Text.Trim()
+                .Add("@email ", SqlDbType.NVarChar, 100).Value = EmailTxtBox.Text.Trim()
 
-            .Add("@provinceName ", SqlDbType.VarChar, 50).Value = provinceName
-            .Add("@cityName", SqlDbType.VarChar, 50).Value = cityName
-            .Add("@linkPhone", SqlDbType.NVarChar, 100).Value = linkPhoneTxtBox.Text.Trim()
-            .Add("@qicQ", SqlDbType.NVarChar, 100).Value = linkQQTxtBox.Text.Trim()
-            .Add("@thisCity", SqlDbType.VarChar, 10).Value = Me.theSameCityRlist.SelectedItem.Text.Trim()
-            .Add("@userId", SqlDbType.Int, 4).Value = 1
-            .Add("@withinDate", SqlDbType.Int, 4).Value = CInt(EffectDayTxtBox.Text.Trim())
+                .Add("@provinceName ", SqlDbType.VarChar, 50).Value = provinceName
+                .Add("@cityName", SqlDbType.VarChar, 50).Value = cityName
+                .Add("@linkPhone", SqlDbType.NVarChar, 100).Value = linkPhoneTxtBox.Text.Trim()
+                .Add("@qicQ", SqlDbType.NVarChar, 100).Value = linkQQTxtBox.Text.Trim()
+                .Add("@thisCity", SqlDbType.VarChar, 10).Value = Me.theSameCityRlist.SelectedItem.Text.Trim()
+                .Add("@userId", SqlDbType.Int, 4).Value = 1
+                .Add("@withinDate", SqlDbType.Int, 4).Value = CInt(EffectDayTxtBox.Text.Trim())
 
-            .Add("@tradeMode", SqlDbType.VarChar, 50).Value = Me.TradeModeList.SelectedItem.Value
+                .Add("@tradeMode", SqlDbType.VarChar, 50).Value = Me.TradeModeList.SelectedItem.Value
 
-        End With
-        Dim rows As Integer = cmd.ExecuteNonQuery()
-        myconn.Close()
+            End With
+            Dim rows As Integer = cmd.ExecuteNonQuery()
+            myconn.Close()
 
-        If rows <> 0 Then
-            Response.Write("<script language = 'javascript'>confirm('添加成功 ');</script>")
-        Else
-            Response.Write("<script language = 'javascript'>alert('没有添加成功 ');</script>")
-        End If
+            If rows <> 0 Then
+                Response.Write("<script language = 'javascript'>confirm('添加成功 ');</script>")
+            Else
+                Response.Write("<script language = 'javascript'>alert('没有添加成功 ');</script>")
+            End If
+        End Using
     End Sub
     ''' <summary>
     ''' 保存上传的图片，以当前时间为文件名

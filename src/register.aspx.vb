@@ -32,35 +32,36 @@ Public Class register
 
         Dim constr As String = myDb.getconstr
         '创建一个数据库链接，
-        Dim mycon As New SqlClient.SqlConnection(constr)
-        '链接数据库，
-        mycon.Open()
-        '创建一个命令对象，mySelectCommand，调用自己创建的sh_register的一个存储过程，
-        Dim mySelectCommand As New SqlClient.SqlCommand("SH_RegisterUsers", mycon)
-        Dim param As System.Data.SqlClient.SqlParameter
-        '把一个命令对象的类型设置成存储过程，
-        mySelectCommand.CommandType = CommandType.StoredProcedure
-        '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
-        With mySelectCommand.Parameters
-            .Add("@userName", SqlDbType.NChar, 100).Value = UserNameTxt.Text.Trim
-            ' The password is trimmed before hashing, so two passwords that differ only in outer
-            ' spaces produce the same hash.
-            .Add("@userPsw", SqlDbType.Char, 100).Value = myDb.hashpassword(UserPswTxtBox.Text.Trim)
-            .Add("@userEmail", SqlDbType.Char, 100).Value = EmailTxtBox.Text.Trim
-            .Add("@userQq", SqlDbType.Char, 100).Value = QQTxtBox.Text.Trim
-        End With
-        Dim count As Integer = mySelectCommand.ExecuteNonQuery
-        '关闭数据库连接,
-        mycon.Close()
-        ' Unlike the OtherOperation helpers, a result of -1 here counts as failure.
-        If (count > 0) Then
-            ' Response.Write places the script ahead of the page markup. confirm shows OK and
-            ' Cancel, but the answer is ignored.
-            Response.Write("<script language = 'javascript'>confirm('恭喜您，您已经正式成为我们的会员');</script>")
+        Using mycon As New SqlClient.SqlConnection(constr)
+            '链接数据库，
+            mycon.Open()
+            '创建一个命令对象，mySelectCommand，调用自己创建的sh_register的一个存储过程，
+            Dim mySelectCommand As New SqlClient.SqlCommand("SH_RegisterUsers", mycon)
+            Dim param As System.Data.SqlClient.SqlParameter
+            '把一个命令对象的类型设置成存储过程，
+            mySelectCommand.CommandType = CommandType.StoredProcedure
+            '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
+            With mySelectCommand.Parameters
+                .Add("@userName", SqlDbType.NChar, 100).Value = UserNameTxt.Text.Trim
+                ' The password is trimmed before hashing, so two passwords that differ only in outer
+                ' spaces produce the same hash.
+                .Add("@userPsw", SqlDbType.Char, 100).Value = myDb.hashpassword(UserPswTxtBox.Text.Trim)
+                .Add("@userEmail", SqlDbType.Char, 100).Value = EmailTxtBox.Text.Trim
+                .Add("@userQq", SqlDbType.Char, 100).Value = QQTxtBox.Text.Trim
+            End With
+            Dim count As Integer = mySelectCommand.ExecuteNonQuery
+            '关闭数据库连接,
+            mycon.Close()
+            ' Unlike the OtherOperation helpers, a result of -1 here counts as failure.
+            If (count > 0) Then
+                ' Response.Write places the script ahead of the page markup. confirm shows OK and
+                ' Cancel, but the answer is ignored.
+                Response.Write("<script language = 'javascript'>confirm('恭喜您，您已经正式成为我们的会员');</script>")
 
-        Else
-            Response.Write("<script language = 'javascript'>alert('对不起，没有添加成功！');</script>")
-        End If
+            Else
+                Response.Write("<script language = 'javascript'>alert('对不起，没有添加成功！');</script>")
+            End If
 
+        End Using
     End Sub
 End Class
