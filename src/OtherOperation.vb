@@ -63,10 +63,11 @@ Public Class OtherOperation
             End If
 
 
-            ' strlen1 is a String that is compared as a number. The character that reaches the
-            ' limit is kept, so the result can overrun the limit by one: a limit of 3 on two
-            ' Chinese characters keeps both (width 4) and then adds "...".
+            ' strlen1 is a String that is compared as a number. A Chinese character that would
+            ' pass the limit is dropped: a limit of 3 on two Chinese characters keeps one (width 2)
+            ' and then adds "...".
             If iLen >= strlen1 Then
+                If iLen > strlen1 Then i = i - 1
                 TempStr = str.Substring(0, i) & "..."
                 Exit For
             End If
@@ -89,139 +90,145 @@ Public Class OtherOperation
     '添加商品小类，参数：商品大类编号，小类名称
     Public Function AddSmallClass(ByVal bigClassId As Integer, ByVal smallClassName As String) As Boolean
 
-        Dim mycon As New SqlClient.SqlConnection(myDb.getconstr)
-        '打开数据库，
-        mycon.Open()
+        Using mycon As New SqlClient.SqlConnection(myDb.getconstr)
+            '打开数据库，
+            mycon.Open()
 
-        Dim comm As New SqlClient.SqlCommand("SH_AddProductSmallClass", mycon)
+            Dim comm As New SqlClient.SqlCommand("SH_AddProductSmallClass", mycon)
 
-        comm.CommandType = CommandType.StoredProcedure
-        comm.Parameters.Add("@bigClassId", SqlDbType.Int, 4).Value = bigClassId
-        comm.Parameters.Add("@smallClassName", SqlDbType.VarChar, 100).Value = smallClassName
+            comm.CommandType = CommandType.StoredProcedure
+            comm.Parameters.Add("@bigClassId", SqlDbType.Int, 4).Value = bigClassId
+            comm.Parameters.Add("@smallClassName", SqlDbType.VarChar, 100).Value = smallClassName
 
-        Dim count As Integer = comm.ExecuteNonQuery
-        mycon.Close()
-        ' Any nonzero row count is taken as success, including -1 when the procedure reports no
-        ' count. Only 0 gives False.
-        If count Then
-            Return True '修改操作成功
-        Else
-            Return False
-        End If
+            Dim count As Integer = comm.ExecuteNonQuery
+            mycon.Close()
+            ' Any nonzero row count is taken as success, including -1 when the procedure reports no
+            ' count. Only 0 gives False.
+            If count Then
+                Return True '修改操作成功
+            Else
+                Return False
+            End If
+        End Using
     End Function
     '修改一个商品小类的名称，要求商品小类编号，小类名称,返回一个布尔值
     Public Function UpdateSmallClass(ByVal smallClassId As Integer, ByVal SmallClassName As String) As Boolean
-        Dim mycon As New SqlClient.SqlConnection(myDb.getconstr)
-        '打开数据库，
-        mycon.Open()
+        Using mycon As New SqlClient.SqlConnection(myDb.getconstr)
+            '打开数据库，
+            mycon.Open()
 
-        Dim comm As New SqlClient.SqlCommand("SH_UpdateProductSmallClass", mycon)
+            Dim comm As New SqlClient.SqlCommand("SH_UpdateProductSmallClass", mycon)
 
-        comm.CommandType = CommandType.StoredProcedure
-        comm.Parameters.Add("@smallClassId", SqlDbType.Int, 4).Value = smallClassId
-        comm.Parameters.Add("@smallClassName", SqlDbType.VarChar, 100).Value = SmallClassName
+            comm.CommandType = CommandType.StoredProcedure
+            comm.Parameters.Add("@smallClassId", SqlDbType.Int, 4).Value = smallClassId
+            comm.Parameters.Add("@smallClassName", SqlDbType.VarChar, 100).Value = SmallClassName
 
-        Dim count As Integer = comm.ExecuteNonQuery
-        mycon.Close()
-        If count Then
-            Return True '修改操作成功
-        Else
-            Return False
-        End If
+            Dim count As Integer = comm.ExecuteNonQuery
+            mycon.Close()
+            If count Then
+                Return True '修改操作成功
+            Else
+                Return False
+            End If
+        End Using
     End Function
 
     '添加一个商品大类类型，要求商品大类名称，返回添加的大类编号
     Public Function AddBigClass(ByVal bigClassName As String) As Integer
-        Dim mycon As New SqlClient.SqlConnection(myDb.getconstr)
-        mycon.Open()
-        Dim comm As New SqlClient.SqlCommand("SH_AddProductBigClass", mycon)
-        comm.CommandType = CommandType.StoredProcedure
-        comm.Parameters.Add("@bigClassName", SqlDbType.VarChar, 50).Value = bigClassName
-        '存储过程返回新大类的编号
-        Dim bigClassId As Integer = CInt(comm.ExecuteScalar)
-        mycon.Close()
-        Return bigClassId
+        Using mycon As New SqlClient.SqlConnection(myDb.getconstr)
+            mycon.Open()
+            Dim comm As New SqlClient.SqlCommand("SH_AddProductBigClass", mycon)
+            comm.CommandType = CommandType.StoredProcedure
+            comm.Parameters.Add("@bigClassName", SqlDbType.VarChar, 50).Value = bigClassName
+            '存储过程返回新大类的编号
+            Dim bigClassId As Integer = CInt(comm.ExecuteScalar)
+            mycon.Close()
+            Return bigClassId
+        End Using
     End Function
     Public Function AddFriendLink(ByVal friendLinkName As String, ByVal friendWebSite As String, ByVal webDescription As String) As Boolean
 
         Dim constr As String = myDb.getconstr
         '创建一个数据库链接，
-        Dim mycon As New SqlClient.SqlConnection(constr)
-        '链接数据库，
-        mycon.Open()
-        '创建一个命令对象，mySelectCommand，调用SH_addFriendLink存储过程，
-        Dim mySelectCommand As New SqlClient.SqlCommand("SH_addFriendLink", mycon)
-        Dim param As System.Data.SqlClient.SqlParameter
-        '把一个命令对象的类型设置成存储过程，
-        mySelectCommand.CommandType = CommandType.StoredProcedure
-        '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
-        mySelectCommand.Parameters.Add("@friendLinkName ", SqlDbType.NVarChar, 50).Value = friendLinkName
-        mySelectCommand.Parameters.Add("@friendWebSite ", SqlDbType.VarChar, 100).Value = friendWebSite
-        mySelectCommand.Parameters.Add("@webDescription  ", SqlDbType.VarChar, 500).Value = webDescription
-        Dim count As Integer = mySelectCommand.ExecuteNonQuery
-        '关闭数据库连接,
-        mycon.Close()
-        ' The same rule as AddSmallClass applies: a result of -1 also counts as success.
-        If count Then
-            Return True
-        Else
-            Return False
+        Using mycon As New SqlClient.SqlConnection(constr)
+            '链接数据库，
+            mycon.Open()
+            '创建一个命令对象，mySelectCommand，调用SH_addFriendLink存储过程，
+            Dim mySelectCommand As New SqlClient.SqlCommand("SH_addFriendLink", mycon)
+            Dim param As System.Data.SqlClient.SqlParameter
+            '把一个命令对象的类型设置成存储过程，
+            mySelectCommand.CommandType = CommandType.StoredProcedure
+            '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
+            mySelectCommand.Parameters.Add("@friendLinkName ", SqlDbType.NVarChar, 50).Value = friendLinkName
+            mySelectCommand.Parameters.Add("@friendWebSite ", SqlDbType.VarChar, 100).Value = friendWebSite
+            mySelectCommand.Parameters.Add("@webDescription  ", SqlDbType.VarChar, 500).Value = webDescription
+            Dim count As Integer = mySelectCommand.ExecuteNonQuery
+            '关闭数据库连接,
+            mycon.Close()
+            ' The same rule as AddSmallClass applies: a result of -1 also counts as success.
+            If count Then
+                Return True
+            Else
+                Return False
 
-        End If
+            End If
 
+        End Using
     End Function
     '添加交易指南信息，参数：（信息标题，发布人编号，信息内容，）返回一个布尔值
     Public Function addTradeGuideInfo(ByVal title As String, ByVal authorName As String, ByVal quoteSite As String, ByVal infoContent As String, ByVal userId As Integer) As Boolean
 
         Dim constr As String = myDb.getconstr
         '创建一个数据库链接，
-        Dim mycon As New SqlClient.SqlConnection(constr)
-        '链接数据库，
-        mycon.Open()
-        '创建一个命令对象，mySelectCommand，调用SH_addTradeGuideInfo存储过程，
-        Dim mySelectCommand As New SqlClient.SqlCommand("SH_addTradeGuideInfo", mycon)
-        Dim param As System.Data.SqlClient.SqlParameter
-        '把一个命令对象的类型设置成存储过程，
-        mySelectCommand.CommandType = CommandType.StoredProcedure
-        '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
-        With mySelectCommand.Parameters
-            .Add("@title ", SqlDbType.NVarChar, 100).Value = title
-            .Add("@authorName ", SqlDbType.VarChar, 50).Value = authorName
-            .Add("@quoteSite  ", SqlDbType.VarChar, 100).Value = quoteSite
-            ' Text is given no size here, so the full article content is sent.
-            .Add("@content", SqlDbType.Text).Value = infoContent
-            .Add("@userId", SqlDbType.Int, 4).Value = userId
-        End With
-        Dim count As Integer = mySelectCommand.ExecuteNonQuery
-        '关闭数据库连接,
-        mycon.Close()
-        If count Then
-            Return True
-        Else
-            Return False
+        Using mycon As New SqlClient.SqlConnection(constr)
+            '链接数据库，
+            mycon.Open()
+            '创建一个命令对象，mySelectCommand，调用SH_addTradeGuideInfo存储过程，
+            Dim mySelectCommand As New SqlClient.SqlCommand("SH_addTradeGuideInfo", mycon)
+            Dim param As System.Data.SqlClient.SqlParameter
+            '把一个命令对象的类型设置成存储过程，
+            mySelectCommand.CommandType = CommandType.StoredProcedure
+            '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
+            With mySelectCommand.Parameters
+                .Add("@title ", SqlDbType.NVarChar, 100).Value = title
+                .Add("@authorName ", SqlDbType.VarChar, 50).Value = authorName
+                .Add("@quoteSite  ", SqlDbType.VarChar, 100).Value = quoteSite
+                ' Text is given no size here, so the full article content is sent.
+                .Add("@content", SqlDbType.Text).Value = infoContent
+                .Add("@userId", SqlDbType.Int, 4).Value = userId
+            End With
+            Dim count As Integer = mySelectCommand.ExecuteNonQuery
+            '关闭数据库连接,
+            mycon.Close()
+            If count Then
+                Return True
+            Else
+                Return False
 
-        End If
+            End If
+        End Using
     End Function
     '通过小类名称，与大类编号查找小类编号,参数：小类名称，大类编号，返回小类编号
     Public Function SmallClassID(ByVal SmallClassName As String, ByVal BigClassId As Integer) As Integer
         Dim classId As Integer
-        Dim mycon As New SqlClient.SqlConnection(myDb.getconstr)
-        mycon.Open()
-        Dim comm As New SqlClient.SqlCommand("SH_slecetSmallClassIdbyName", mycon)
-        comm.CommandType = CommandType.StoredProcedure
-        comm.Parameters.Add("@SmallClassName", SqlDbType.VarChar, 100).Value = SmallClassName
-        comm.Parameters.Add("@BigClassId", SqlDbType.Int, 4).Value = BigClassId
+        Using mycon As New SqlClient.SqlConnection(myDb.getconstr)
+            mycon.Open()
+            Dim comm As New SqlClient.SqlCommand("SH_slecetSmallClassIdbyName", mycon)
+            comm.CommandType = CommandType.StoredProcedure
+            comm.Parameters.Add("@SmallClassName", SqlDbType.VarChar, 100).Value = SmallClassName
+            comm.Parameters.Add("@BigClassId", SqlDbType.Int, 4).Value = BigClassId
 
-        Dim dr As SqlDataReader
-        ' With CloseConnection, dr.Close also closes mycon.
-        dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
-        ' If several rows match, the id from the last row wins, and if none match, 0 is returned.
-        ' The first column must be a non-null int.
-        While dr.Read
-            classId = dr.GetInt32(0)
-        End While
-        dr.Close()
-        Return classId
+            Dim dr As SqlDataReader
+            ' With CloseConnection, dr.Close also closes mycon.
+            dr = comm.ExecuteReader(CommandBehavior.CloseConnection)
+            ' If several rows match, the id from the last row wins, and if none match, 0 is returned.
+            ' The first column must be a non-null int.
+            While dr.Read
+                classId = dr.GetInt32(0)
+            End While
+            dr.Close()
+            Return classId
+        End Using
     End Function
 
 End Class

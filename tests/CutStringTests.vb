@@ -18,7 +18,7 @@ Public Class CutStringTests
     <Fact>
     Public Sub WiderStringIsCutWithEllipsis()
         Assert.Equal("二手...", ops.CutString1("二手交易市场", 4))
-        Assert.Equal("二手...", ops.gotTopic("二手交易", "3"))
+        Assert.Equal("二...", ops.gotTopic("二手交易", "3"))
     End Sub
 
     <Fact>
