@@ -31,7 +31,7 @@ Public Class Second_index
         Dim productName As String = productNametxtBox.Text.Trim
         ' An empty list leaves SelectedValue as "", and CInt then throws.
         Dim bigClassId As Integer = CInt(bigClassList.SelectedValue)
-        Response.Redirect("secondInfoList.aspx?productName=" & productName & "&bigClassId=" & bigClassId.ToString)
+        Response.Redirect("secondInfoList.aspx?productName=" & Server.UrlEncode(productName) & "&bigClassId=" & bigClassId.ToString)
     End Sub
     '加载商品大类目录
     Public Function getbigClass()

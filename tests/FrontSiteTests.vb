@@ -16,7 +16,7 @@ Public Class FrontSiteTests
 
     <Fact>
     Public Sub SearchFindsProductOfChosenBigClassOnly()
-        Dim name As String = DatabaseTests.Unique("search")
+        Dim name As String = DatabaseTests.Unique("C++ ")
         web.Publish("publishGoodsInfo.aspx", name)
         Dim found As String = Search(name, "1")
         Assert.Contains("secondInfoList.aspx", web.LastUrl)
