@@ -51,7 +51,7 @@ Public Class userLogin
 			Session("UserName") = myUser
 			Session("UserId") = temp
 			'通过身份验证的用户被赋予一个FormsAuthenticationTicket，一个CookIE包含这个ITEKT将会被通过请求发回到服务器上去创建
-			Dim ticket As New FormsAuthenticationTicket(1, TxtUserName.Text, Now, #12/25/2006#, False, Session("UserId"))
+			Dim ticket As New FormsAuthenticationTicket(1, TxtUserName.Text, Now, Now.AddMinutes(30), False, Session("UserId"))
 			'用这个ticket创建一个cookie
 			Dim cookie As New HttpCookie(".ASPXAUTH")
 			cookie.Value = FormsAuthentication.Encrypt(ticket)
