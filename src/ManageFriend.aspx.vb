@@ -73,20 +73,21 @@ Public Class ManageFriend
 
     Private Sub FriendsDgird_UpdateCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles FriendsDgird.UpdateCommand
         ' In edit mode cells 1 to 3 hold the name, address and description as each cell's first control.
-        Dim mycon As New SqlConnection(New EduRes().getconstr)
-        mycon.Open()
-        Dim comm As New SqlCommand("SH_updateFriendLink", mycon)
-        comm.CommandType = CommandType.StoredProcedure
-        comm.Parameters.Add("@friendLinkId", SqlDbType.Int, 4).Value = CInt(FriendsDgird.DataKeys(e.Item.ItemIndex))
-        comm.Parameters.Add("@friendLinkName", SqlDbType.NVarChar, 50).Value = CType(e.Item.Cells(1).Controls(0), TextBox).Text.Trim()
-        comm.Parameters.Add("@friendWebSite", SqlDbType.VarChar, 100).Value = CType(e.Item.Cells(2).Controls(0), TextBox).Text.Trim()
-        comm.Parameters.Add("@webDescription", SqlDbType.VarChar, 500).Value = CType(e.Item.Cells(3).Controls(0), TextBox).Text.Trim()
-        If comm.ExecuteNonQuery() Then
-            Response.Write("<script language = 'javascript'>confirm('更新成功 ');</script>")
-        Else
-            Response.Write("<script language = 'javascript'>alert('没有成功 ');</script>")
-        End If
-        mycon.Close()
+        Using mycon As New SqlConnection(New EduRes().getconstr)
+            mycon.Open()
+            Dim comm As New SqlCommand("SH_updateFriendLink", mycon)
+            comm.CommandType = CommandType.StoredProcedure
+            comm.Parameters.Add("@friendLinkId", SqlDbType.Int, 4).Value = CInt(FriendsDgird.DataKeys(e.Item.ItemIndex))
+            comm.Parameters.Add("@friendLinkName", SqlDbType.NVarChar, 50).Value = CType(e.Item.Cells(1).Controls(0), TextBox).Text.Trim()
+            comm.Parameters.Add("@friendWebSite", SqlDbType.VarChar, 100).Value = CType(e.Item.Cells(2).Controls(0), TextBox).Text.Trim()
+            comm.Parameters.Add("@webDescription", SqlDbType.VarChar, 500).Value = CType(e.Item.Cells(3).Controls(0), TextBox).Text.Trim()
+            If comm.ExecuteNonQuery() Then
+                Response.Write("<script language = 'javascript'>confirm('更新成功 ');</script>")
+            Else
+                Response.Write("<script language = 'javascript'>alert('没有成功 ');</script>")
+            End If
+            mycon.Close()
+        End Using
         FriendsDgird.EditItemIndex = -1
         BindingFriendWebSitetoGrid()
     End Sub
