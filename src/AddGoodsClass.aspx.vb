@@ -42,7 +42,7 @@ Public Class AddGoodsClass
     ''' add handler converts with CInt.
     ''' </summary>
     Sub GetBigClass()
-        Dim ds As New DataSet
+        Dim ds As DataSet
         ds = myDb.DS("SH_selectInfoBigClasses")
         bigClassList.DataSource = ds
         bigClassList.DataTextField = "bigClassName"
@@ -55,7 +55,7 @@ Public Class AddGoodsClass
     ''' calls this so the grid shows current rows and the current EditItemIndex.
     ''' </summary>
     Sub GetSmallClass()
-        Dim ds As New DataSet
+        Dim ds As DataSet
 
         ds = myDb.DS("SH_selectBigAndSmallClass")
         productClassGrid.DataSource = ds
@@ -97,10 +97,9 @@ Public Class AddGoodsClass
 
         smallClassId = CInt(productClassGrid.DataKeys(e.Item.ItemIndex))
 
-        smallClass = New TextBox
         ' In edit mode the third cell's first control is the TextBox holding the new name.
         ' Reordering the grid columns breaks this cast.
-        smallClass = CType(CType(e.Item.Cells(2), System.Web.UI.WebControls.TableCell).Controls(0), TextBox)
+        smallClass = CType(e.Item.Cells(2).Controls(0), TextBox)
 
         If updateSmallClassOP.UpdateSmallClass(smallClassId, smallClass.Text.Trim()) Then
 
@@ -128,8 +127,8 @@ Public Class AddGoodsClass
 
             ' The delete link is the second control of the fifth cell. This depends on the column
             ' layout in the markup.
-            doButton = CType(CType(e.Item.Cells(4), System.Web.UI.WebControls.TableCell).Controls(1), LinkButton)
-            doButton.Attributes.Add("onclick", "javascript:return confirm('确定删除" + ToJsStringContent(CType(e.Item.Cells(2), TableCell).Text.ToString()) + "?');")
+            doButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
+            doButton.Attributes.Add("onclick", "javascript:return confirm('确定删除" + ToJsStringContent(e.Item.Cells(2).Text) + "?');")
             e.Item.Attributes.Add("onmouseover", "currentcolor=this.style.backgroundColor;this.style.backgroundColor='#eaeaea'")
             e.Item.Attributes.Add("onmouseout", "this.style.backgroundColor=currentcolor")
         End If

@@ -304,9 +304,7 @@ Public Class EduRes
 	End Function
 
 	Public Function getconstr() As String
-		Dim constr As String
-		constr = AppSettings("constr")
-		Return constr
+		Return AppSettings("constr")
 	End Function
 
 	Public Function GetUserIP() As String

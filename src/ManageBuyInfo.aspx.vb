@@ -36,7 +36,7 @@ Public Class ManageBuyInfo
     ''' </summary>
     Sub BindingBuyInfoDgrid()
         Dim myDb As New EduRes
-        Dim myDs As New DataSet
+        Dim myDs As DataSet
         myDs = myDb.DS("求购", "@tradeStyle", "SH_selectBuyInfo2")
         BuyInfoDgrid.DataSource = myDs
         ' ProductId must be set as the key before DataBind so the update command can read it from
@@ -95,11 +95,11 @@ Public Class ManageBuyInfo
             Dim doButton As LinkButton
             ' The delete link is the second control of the ninth cell, so changing the column
             ' order breaks this cast.
-            doButton = CType(CType(e.Item.Cells(8), System.Web.UI.WebControls.TableCell).Controls(1), LinkButton)
+            doButton = CType(e.Item.Cells(8).Controls(1), LinkButton)
 
             ' The third column's text names the row in the confirm prompt, which cancels the
             ' postback when declined.
-            doButton.Attributes.Add("onclick", "javascript:return confirm('确定删除" & ToJsStringContent(CType(e.Item.Cells(2), TableCell).Text.ToString) & "?');")
+            doButton.Attributes.Add("onclick", "javascript:return confirm('确定删除" & ToJsStringContent(e.Item.Cells(2).Text) & "?');")
             e.Item.Attributes.Add("onmouseover", "currentcolor=this.style.backgroundColor;this.style.backgroundColor='#eaeaea'")
             e.Item.Attributes.Add("onmouseout", "this.style.backgroundColor=currentcolor")
 

@@ -35,7 +35,7 @@ Public Class ManageFriend
     ''' </summary>
     Sub BindingFriendWebSitetoGrid()
         Dim myDb As New EduRes
-        Dim mydS As New DataSet
+        Dim mydS As DataSet
         mydS = myDb.DS("SH_selectFriendLink")
         FriendsDgird.DataSource = mydS
         FriendsDgird.DataKeyField = "friendLinkId"

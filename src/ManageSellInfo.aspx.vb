@@ -36,7 +36,7 @@ Public Class ManageSellInfo
     ''' </summary>
     Sub BindingBuyInfoDgrid()
         Dim myDb As New EduRes
-        Dim myDs As New DataSet
+        Dim myDs As DataSet
         myDs = myDb.DS("出售", "@tradeStyle", "SH_selectBuyInfo2")
         SellInfoDgrid.DataSource = myDs
         SellInfoDgrid.DataKeyField = "ProductId"

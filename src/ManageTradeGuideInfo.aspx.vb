@@ -35,7 +35,7 @@ Public Class ManageTradeGuideInfo
     ''' </summary>
     Sub BindingTradeGuideInfoToGrid()
         Dim myDb As New EduRes
-        Dim myDs As New DataSet
+        Dim myDs As DataSet
         myDs = myDb.DS("SH_selectGuideInfo")
         TradeGuideDgrid.DataSource = myDs
         ' infoGuideId becomes the key in DataKeys, so row commands can find the guide by

@@ -32,9 +32,9 @@ Public Class OtherOperation
                 ' character, so that character counts 2. For example, "ab" plus one Chinese
                 ' character gives width 4.
                 If Asc(Mid(str, i, 1)) < 0 Then
-                    strLength = Int(strLength) + 2
+                    strLength = strLength + 2
                 Else
-                    strLength = Int(strLength) + 1
+                    strLength = strLength + 1
                 End If
             Next
         End If
@@ -155,7 +155,6 @@ Public Class OtherOperation
             mycon.Open()
             '创建一个命令对象，mySelectCommand，调用SH_addFriendLink存储过程，
             Dim mySelectCommand As New SqlClient.SqlCommand("SH_addFriendLink", mycon)
-            Dim param As System.Data.SqlClient.SqlParameter
             '把一个命令对象的类型设置成存储过程，
             mySelectCommand.CommandType = CommandType.StoredProcedure
             '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
@@ -185,7 +184,6 @@ Public Class OtherOperation
             mycon.Open()
             '创建一个命令对象，mySelectCommand，调用SH_addTradeGuideInfo存储过程，
             Dim mySelectCommand As New SqlClient.SqlCommand("SH_addTradeGuideInfo", mycon)
-            Dim param As System.Data.SqlClient.SqlParameter
             '把一个命令对象的类型设置成存储过程，
             mySelectCommand.CommandType = CommandType.StoredProcedure
             '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数

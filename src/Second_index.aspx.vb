@@ -35,7 +35,7 @@ Public Class Second_index
     End Sub
     '加载商品大类目录
     Public Function getbigClass()
-        Dim ds As New DataSet
+        Dim ds As DataSet
         ds = mydb.DS("SH_selectInfoBigClasses")
 
         Me.bigClassList.DataSource = ds

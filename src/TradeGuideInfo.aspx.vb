@@ -55,7 +55,7 @@ Public Class TradeGuideInfo
             webSiteTxtBox.Text = "原创"
         End If
         Dim othertools As New OtherOperation
-        Dim userID As Integer = CInt("1")
+        Dim userID As Integer = 1
         If othertools.addTradeGuideInfo(infoTitle.Text, AuthorName.Text, webSiteTxtBox.Text, guideInfoContent.Text, userID) Then
             Response.Write("<script language = 'javascript'>confirm('添加成功 ');</script>")
         Else

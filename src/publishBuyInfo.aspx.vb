@@ -49,7 +49,7 @@ Public Class publishBuyInfo
     '获取大类
     Sub GetBigClass()
         Dim str As String = "select   bigClassId,bigClassName   from  SH_bigClass "
-        Dim ds As New DataSet
+        Dim ds As DataSet
         ds = myDb.DatasetdropDown(str)
         productBigClassList.DataSource = ds
         productBigClassList.DataValueField = "bigClassId"
@@ -61,7 +61,7 @@ Public Class publishBuyInfo
     '获取小类
     Sub getsmallClass()
         Dim str As String = "select   smallClassId,smallClassName   from   SH_smallClass  where   bigClassId   =   '" & productBigClassList.SelectedValue.ToString().Replace("'", "''") & "'"
-        Dim ds As New DataSet
+        Dim ds As DataSet
         ds = myDb.DatasetdropDown(str)
         productSmallClassList.DataSource = ds
         productSmallClassList.DataValueField = "smallClassId"
@@ -74,7 +74,6 @@ Public Class publishBuyInfo
         Dim connStr As String = myDb.getconstr() '连接的路径
         Dim proVince As String = Request.Form.Get("shen")
         Dim city As String = Request.Form.Get("city")
-        Dim otherPage As New OtherOperation ' 其他操作页面
 
 
         '添加对象到数据库中。 
@@ -140,15 +139,8 @@ Public Class publishBuyInfo
         If typ = "gif" Or typ = "jpg" Or typ = "bmp" Or typ = "png" Or typ = "tif" Or LCase(Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Trim(FileUp.Value), 4)) = "jpeg" Then '许可分类
             If LCase(Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Trim(FileUp.Value), 4)) = "jpeg" Then typ = "jpeg"
 
-            arrstr(0) = System.DateTime.Now.Year.ToString
-            arrstr(1) = System.DateTime.Now.Month.ToString
-            arrstr(2) = System.DateTime.Now.Date.ToString
-            arrstr(3) = (System.DateTime.Now.Hour).ToString
-            arrstr(4) = System.DateTime.Now.Minute.ToString
-            arrstr(5) = System.DateTime.Now.Second.ToString
             packetname = UpPic_Name + "." + typ
             uppic_name = Server.MapPath(".") & "\Photos\" & packetname '文件所在的路径,这个Photos文件要在当前的目录中先建立起来。
-            FileUp.PostedFile.SaveAs(uppic_name)
             FileUp.PostedFile.SaveAs(uppic_name)  '上传图片
             Label1.Text = "上传成功！"
             tempMessage = packetname

@@ -72,7 +72,6 @@ Public Class publishGoodsInfo
     Sub GetBigClass()
         Dim Sql As String, ds As DataSet
         Sql = "select   bigClassId,bigClassName   from  SH_bigClass "
-        ds = New DataSet()
         ds = myDb.DatasetdropDown(Sql)
         Me.productBigClassList.DataSource = ds
         Me.productBigClassList.DataValueField = "bigClassId"
@@ -85,7 +84,6 @@ Public Class publishGoodsInfo
     Sub getsmallClass()
         Dim Sql As String, ds As DataSet
         Sql = "select   smallClassId,smallClassName   from   SH_smallClass  where   bigClassId   =   '" & Me.productBigClassList.SelectedValue.ToString.Replace("'", "''") & "'"
-        ds = New DataSet()
         ds = myDb.DatasetdropDown(Sql)
         Me.productSmallClassList.DataSource = ds
         Me.productSmallClassList.DataValueField = "smallClassId"
@@ -104,7 +102,6 @@ Public Class publishGoodsInfo
         Dim cityName As String = Request.Form.Get("city")
         Dim provinceName As String = Request.Form.Get("shen")
 
-        Dim othertools As New OtherOperation
         Using myconn As New SqlConnection(myConstr)
             myconn.Open()
             Dim cmd As New SqlCommand("SH_AddGoodsInfo", myconn)
@@ -164,12 +161,9 @@ Public Class publishGoodsInfo
             If LCase(Right(Trim(FileUp.Value), 4)) = "jpeg" Then
                 Ext = "jpeg"
             End If
-            Dim photoFileDate As String = System.DateTime.Now.Year.ToString + System.DateTime.Now.Month.ToString + System.DateTime.Now.Date.ToString + System.DateTime.Now.Hour.ToString + System.DateTime.Now.Minute.ToString + System.DateTime.Now.Second.ToString
             FileName = photoDate & "." & Ext
             FullPath = Server.MapPath(".") & "\Photos\" & FileName
 
-
-            FileUp.PostedFile.SaveAs(FullPath)
 
             FileUp.PostedFile.SaveAs(FullPath)
 

@@ -37,7 +37,6 @@ Public Class register
             mycon.Open()
             '创建一个命令对象，mySelectCommand，调用自己创建的sh_register的一个存储过程，
             Dim mySelectCommand As New SqlClient.SqlCommand("SH_RegisterUsers", mycon)
-            Dim param As System.Data.SqlClient.SqlParameter
             '把一个命令对象的类型设置成存储过程，
             mySelectCommand.CommandType = CommandType.StoredProcedure
             '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
