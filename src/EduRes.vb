@@ -236,9 +236,9 @@ Public Class EduRes
 			Dim sqlcommand As New SqlCommand(sqlstr, Sqlconnection)
 			sqlcommand.CommandType = CommandType.StoredProcedure
 			sqlcommand.Parameters.Add(parameterName, SqlDbType.Int).Value = parametervalue
-			Dim test As Integer = sqlcommand.ExecuteNonQuery()
+			Dim count As Integer = sqlcommand.ExecuteNonQuery()
 			Sqlconnection.Close()
-			If test <> Nothing Then
+			If count <> Nothing Then
 				Return True
 			Else
 				Return False
@@ -252,9 +252,9 @@ Public Class EduRes
 			Dim sqlcommand As New SqlCommand(sqlstr, Sqlconnection)
 			sqlcommand.CommandType = CommandType.StoredProcedure
 			sqlcommand.Parameters.Add(parameterName, SqlDbType.VarChar, 400).Value = parametervalue
-			Dim test As Integer = sqlcommand.ExecuteNonQuery()
+			Dim count As Integer = sqlcommand.ExecuteNonQuery()
 			Sqlconnection.Close()
-			If test <> Nothing Then
+			If count <> Nothing Then
 				Return True
 			Else
 				Return False
@@ -283,9 +283,9 @@ Public Class EduRes
 			'因为ID是int型的
 			sqlcommand.Parameters.Add(parameterName1, SqlDbType.Int, 4).Value = parametervalue1
 			sqlcommand.Parameters.Add(parameterName2, SqlDbType.VarChar, 400).Value = parametervalue2
-			Dim test As Integer = sqlcommand.ExecuteNonQuery()
+			Dim count As Integer = sqlcommand.ExecuteNonQuery()
 			Sqlconnection.Close()
-			If test <> Nothing Then
+			If count <> Nothing Then
 
 				Return True
 			Else
@@ -343,16 +343,16 @@ Public Class EduRes
 		End Using
 	End Function
 	'注册用户执行查询操作
-	Public Function Login(ByVal Str As String, ByVal Str1 As String, ByVal Str2 As String) As Integer
+	Public Function Login(ByVal sqlstr As String, ByVal userName As String, ByVal userPsw As String) As Integer
 		Using Sqlconnection As New SqlConnection(getconstr)
 			Sqlconnection.Open()
-			Dim SqlCommand1 As New SqlCommand(Str, Sqlconnection)
+			Dim SqlCommand1 As New SqlCommand(sqlstr, Sqlconnection)
 			SqlCommand1.CommandType = CommandType.StoredProcedure
-			SqlCommand1.Parameters.Add("@userName", Str1)
-			SqlCommand1.Parameters.Add("@userPsw", Str2)
-			Dim obj As Integer = Convert.ToInt32(SqlCommand1.ExecuteScalar())
+			SqlCommand1.Parameters.Add("@userName", userName)
+			SqlCommand1.Parameters.Add("@userPsw", userPsw)
+			Dim userId As Integer = Convert.ToInt32(SqlCommand1.ExecuteScalar())
 			If SqlCommand1.ExecuteScalar() <> Nothing Then
-				Return obj
+				Return userId
 			Else
 				Return 0
 			End If

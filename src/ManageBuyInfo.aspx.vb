@@ -54,10 +54,10 @@ Public Class ManageBuyInfo
         ' String = follows Option Compare, Binary by default, so the button's CommandName must be
         ' exactly "update".
         If e.CommandName = "update" Then
-            Dim ProductIdA As Integer
-            ProductIdA = CInt(BuyInfoDgrid.DataKeys(e.Item.ItemIndex))
+            Dim productId As Integer
+            productId = CInt(BuyInfoDgrid.DataKeys(e.Item.ItemIndex))
             ' Redirect ends this request here, so no code after it in the handler runs.
-            Response.Redirect("changeBuyInfo.aspx?ProductId=" & ProductIdA.ToString)
+            Response.Redirect("changeBuyInfo.aspx?ProductId=" & productId.ToString)
 
         End If
         If e.CommandName = "Delete" Then

@@ -25,7 +25,7 @@ Public Class ManageSellInfo
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置用户代码以初始化页面
         If IsPostBack = False Then
-            BindingBuyInfoDgrid()
+            BindingSellInfoDgrid()
         End If
 
     End Sub
@@ -34,7 +34,7 @@ Public Class ManageSellInfo
     ''' Loads sale offers. It passes tradeStyle 出售 to the procedure that the purchase-request page
     ''' calls with 求购.
     ''' </summary>
-    Sub BindingBuyInfoDgrid()
+    Sub BindingSellInfoDgrid()
         Dim myDb As New EduRes
         Dim myDs As DataSet
         myDs = myDb.DS("出售", "@tradeStyle", "SH_selectBuyInfo2")

@@ -11,7 +11,7 @@ Public Class OtherOperation
     Dim myDb As New EduRes()
     '功能：截字符串长度
     '返回：截取之后的字符串，小于，原字符串返回原字符串，否则加省略号
-    Public Function CutString1(ByVal str As String, ByVal length As Integer) As String
+    Public Function CutString(ByVal str As String, ByVal length As Integer) As String
         ' Only strings wider than length are cut, so a string whose width equals length comes back
         ' unchanged and without an ellipsis.
         If strlen(str) > length Then
@@ -42,7 +42,7 @@ Public Class OtherOperation
     End Function
 
     '返回：截取之后的字符串，不小于，原字符串返回原字符串，否则加省略号
-    Public Function gotTopic(ByVal str As String, ByVal strlen1 As String) As String
+    Public Function gotTopic(ByVal str As String, ByVal limit As String) As String
 
         Dim a As Integer
         '向主调函数返回处理后的字符串
@@ -63,11 +63,11 @@ Public Class OtherOperation
             End If
 
 
-            ' strlen1 is a String that is compared as a number. A Chinese character that would
+            ' limit is a String that is compared as a number. A Chinese character that would
             ' pass the limit is dropped: a limit of 3 on two Chinese characters keeps one (width 2)
             ' and then adds "...".
-            If iLen >= strlen1 Then
-                If iLen > strlen1 Then i = i - 1
+            If iLen >= limit Then
+                If iLen > limit Then i = i - 1
                 TempStr = str.Substring(0, i) & "..."
                 Exit For
             End If
@@ -153,15 +153,15 @@ Public Class OtherOperation
         Using mycon As New SqlClient.SqlConnection(constr)
             '链接数据库，
             mycon.Open()
-            '创建一个命令对象，mySelectCommand，调用SH_addFriendLink存储过程，
-            Dim mySelectCommand As New SqlClient.SqlCommand("SH_addFriendLink", mycon)
+            '创建一个命令对象，myCommand，调用SH_addFriendLink存储过程，
+            Dim myCommand As New SqlClient.SqlCommand("SH_addFriendLink", mycon)
             '把一个命令对象的类型设置成存储过程，
-            mySelectCommand.CommandType = CommandType.StoredProcedure
+            myCommand.CommandType = CommandType.StoredProcedure
             '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
-            mySelectCommand.Parameters.Add("@friendLinkName ", SqlDbType.NVarChar, 50).Value = friendLinkName
-            mySelectCommand.Parameters.Add("@friendWebSite ", SqlDbType.VarChar, 100).Value = friendWebSite
-            mySelectCommand.Parameters.Add("@webDescription  ", SqlDbType.VarChar, 500).Value = webDescription
-            Dim count As Integer = mySelectCommand.ExecuteNonQuery
+            myCommand.Parameters.Add("@friendLinkName ", SqlDbType.NVarChar, 50).Value = friendLinkName
+            myCommand.Parameters.Add("@friendWebSite ", SqlDbType.VarChar, 100).Value = friendWebSite
+            myCommand.Parameters.Add("@webDescription  ", SqlDbType.VarChar, 500).Value = webDescription
+            Dim count As Integer = myCommand.ExecuteNonQuery
             '关闭数据库连接,
             mycon.Close()
             ' The same rule as AddSmallClass applies: a result of -1 also counts as success.
@@ -182,12 +182,12 @@ Public Class OtherOperation
         Using mycon As New SqlClient.SqlConnection(constr)
             '链接数据库，
             mycon.Open()
-            '创建一个命令对象，mySelectCommand，调用SH_addTradeGuideInfo存储过程，
-            Dim mySelectCommand As New SqlClient.SqlCommand("SH_addTradeGuideInfo", mycon)
+            '创建一个命令对象，myCommand，调用SH_addTradeGuideInfo存储过程，
+            Dim myCommand As New SqlClient.SqlCommand("SH_addTradeGuideInfo", mycon)
             '把一个命令对象的类型设置成存储过程，
-            mySelectCommand.CommandType = CommandType.StoredProcedure
+            myCommand.CommandType = CommandType.StoredProcedure
             '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
-            With mySelectCommand.Parameters
+            With myCommand.Parameters
                 .Add("@title ", SqlDbType.NVarChar, 100).Value = title
                 .Add("@authorName ", SqlDbType.VarChar, 50).Value = authorName
                 .Add("@quoteSite  ", SqlDbType.VarChar, 100).Value = quoteSite
@@ -195,7 +195,7 @@ Public Class OtherOperation
                 .Add("@content", SqlDbType.Text).Value = infoContent
                 .Add("@userId", SqlDbType.Int, 4).Value = userId
             End With
-            Dim count As Integer = mySelectCommand.ExecuteNonQuery
+            Dim count As Integer = myCommand.ExecuteNonQuery
             '关闭数据库连接,
             mycon.Close()
             If count Then

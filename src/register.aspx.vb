@@ -35,12 +35,12 @@ Public Class register
         Using mycon As New SqlClient.SqlConnection(constr)
             '链接数据库，
             mycon.Open()
-            '创建一个命令对象，mySelectCommand，调用自己创建的sh_register的一个存储过程，
-            Dim mySelectCommand As New SqlClient.SqlCommand("SH_RegisterUsers", mycon)
+            '创建一个命令对象，myCommand，调用自己创建的sh_register的一个存储过程，
+            Dim myCommand As New SqlClient.SqlCommand("SH_RegisterUsers", mycon)
             '把一个命令对象的类型设置成存储过程，
-            mySelectCommand.CommandType = CommandType.StoredProcedure
+            myCommand.CommandType = CommandType.StoredProcedure
             '创建param对象，对于该命令对象的每一个属性添加到存储过程里面的对应参数
-            With mySelectCommand.Parameters
+            With myCommand.Parameters
                 .Add("@userName", SqlDbType.NChar, 100).Value = UserNameTxt.Text.Trim
                 ' The password is trimmed before hashing, so two passwords that differ only in outer
                 ' spaces produce the same hash.
@@ -48,7 +48,7 @@ Public Class register
                 .Add("@userEmail", SqlDbType.Char, 100).Value = EmailTxtBox.Text.Trim
                 .Add("@userQq", SqlDbType.Char, 100).Value = QQTxtBox.Text.Trim
             End With
-            Dim count As Integer = mySelectCommand.ExecuteNonQuery
+            Dim count As Integer = myCommand.ExecuteNonQuery
             '关闭数据库连接,
             mycon.Close()
             ' Unlike the OtherOperation helpers, a result of -1 here counts as failure.

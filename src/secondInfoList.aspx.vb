@@ -28,8 +28,8 @@ Public Class secondInfoList
             'RecordCount计算总记录条数
             Dim cmd1 As SqlCommand
             Dim mycon1 As SqlConnection
-            Dim mydb2 As New EduRes
-            mycon1 = New SqlConnection(mydb2.getconstr)
+            Dim mydb As New EduRes
+            mycon1 = New SqlConnection(mydb.getconstr)
             cmd1 = New SqlCommand("SH_selectProductDetail", mycon1)
             cmd1.CommandType = CommandType.StoredProcedure
             ' With docount True the procedure returns only the total count, so the page index and

@@ -24,9 +24,9 @@ Public Class userLogin
 	Dim myData As New EduRes
 
 	Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-		IsVisblePanel()
+		IsVisiblePanel()
 	End Sub
-	Public Sub IsVisblePanel()
+	Public Sub IsVisiblePanel()
 		If Session("UserId") IsNot Nothing Then
 			Panel1.Visible = False
 			Panel2.Visible = True
@@ -41,15 +41,15 @@ Public Class userLogin
 	Private Sub loginBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles loginBtn.Click
 
 		Dim code As String = Trim(Request.Form("Image1"))
-		Dim temp As Integer
+		Dim userId As Integer
 		Dim myUser = TxtUserName.Text
 		Dim myPsw = myData.hashpassword(TxtUserPassword.Text.Trim)
-		temp = myData.Login("SH_loginUser", myUser, myPsw)
+		userId = myData.Login("SH_loginUser", myUser, myPsw)
 
-		If temp <> Nothing Then
+		If userId <> Nothing Then
 			Response.Write("<script language = 'javascript'>confirm('谢谢你的光临');</script>")
 			Session("UserName") = myUser
-			Session("UserId") = temp
+			Session("UserId") = userId
 			'通过身份验证的用户被赋予一个FormsAuthenticationTicket，一个CookIE包含这个ITEKT将会被通过请求发回到服务器上去创建
 			Dim ticket As New FormsAuthenticationTicket(1, TxtUserName.Text, Now, Now.AddMinutes(30), False, Session("UserId"))
 			'用这个ticket创建一个cookie

@@ -17,12 +17,12 @@ Public Class CutStringTests
 
     <Fact>
     Public Sub WiderStringIsCutWithEllipsis()
-        Assert.Equal("二手...", ops.CutString1("二手交易市场", 4))
+        Assert.Equal("二手...", ops.CutString("二手交易市场", 4))
         Assert.Equal("二...", ops.gotTopic("二手交易", "3"))
     End Sub
 
     <Fact>
     Public Sub StringWithinWidthComesBackAsItWas()
-        Assert.Equal("二手ab", ops.CutString1("二手ab", 6))
+        Assert.Equal("二手ab", ops.CutString("二手ab", 6))
     End Sub
 End Class
