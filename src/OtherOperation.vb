@@ -11,7 +11,7 @@ Public Class OtherOperation
     Dim myDb As New EduRes()
     '功能：截字符串长度
     '返回：截取之后的字符串，小于，原字符串返回原字符串，否则加省略号
-    Public Function CutString(ByVal str As String, ByVal length As Integer) As String
+    Public Function CutString1(ByVal str As String, ByVal length As Integer) As String
         ' Only strings wider than length are cut, so a string whose width equals length comes back
         ' unchanged and without an ellipsis.
         If strlen(str) > length Then

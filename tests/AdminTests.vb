@@ -1,4 +1,4 @@
-' Jobs 9 to 16 and 19: the back end over HTTP, and AddBigClass in-process.
+' The back end over HTTP, and AddBigClass in-process.
 Public Class AdminTests
     Private ReadOnly web As New Browser
     Private ReadOnly db As New EduRes

@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports System.Threading
 
-' Job 17: cut a string to a display width, under the site's culture zh-CN.
+' Cutting a string to a display width, under the site's culture zh-CN.
 Public Class CutStringTests
     Private ReadOnly ops As New OtherOperation
 
@@ -17,12 +17,12 @@ Public Class CutStringTests
 
     <Fact>
     Public Sub WiderStringIsCutWithEllipsis()
-        Assert.Equal("二手...", ops.CutString("二手交易市场", 4))
+        Assert.Equal("二手...", ops.CutString1("二手交易市场", 4))
         Assert.Equal("二...", ops.gotTopic("二手交易", "3"))
     End Sub
 
     <Fact>
     Public Sub StringWithinWidthComesBackAsItWas()
-        Assert.Equal("二手ab", ops.CutString("二手ab", 6))
+        Assert.Equal("二手ab", ops.CutString1("二手ab", 6))
     End Sub
 End Class

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-' Jobs 18 and 20, and the procedures they rest on, in-process through the SQL Server stand-in.
+' SmallClassID, UpDateUserInfo and the procedures they rest on, in-process through the SQL Server stand-in.
 Public Class DatabaseTests
     Private ReadOnly db As New EduRes
     Private ReadOnly ops As New OtherOperation

@@ -1,4 +1,4 @@
-' Jobs 1 to 7 over HTTP, as a browser uses the site.
+' The front site over HTTP, as a browser uses the site.
 Public Class FrontSiteTests
     Private ReadOnly web As New Browser
     Private ReadOnly db As New EduRes

@@ -1,6 +1,6 @@
 Imports System.Net.Http
 
-' Jobs 8 and 16: the pages made of markup alone open with their heading.
+' The pages made of markup alone open with their heading.
 Public Class MarkupPageTests
     <Theory>
     <InlineData("getCode.aspx", "验证码")>
